@@ -9,6 +9,10 @@ Module Module1
     Public strC As String
     Public strX As String
     Public intR As Integer
+    Public Sub Main()
+        Program.InitProgram("MRQB", False, False, True)
+        Application.Run(FrmICB)
+    End Sub
     Public Function IsValid() As Boolean
         If strBIN = "" Then
             MsgBox("Macrium Reflect not found.", vbCritical, "Macrium Reflect Quick Backup")
