@@ -43,13 +43,7 @@ Public Class BackupTests
         Assert.EndsWith(" power=Y", IO.File.ReadAllLines(log).Last())
 
         ' The next start shows what the backup saved.
-        w = Window(fresh:=True)
-        w.Show()
-        Assert.Equal(definition, w.Label1.Text)
-        Assert.Equal("Differential", w.ComboBox1.Text)
-        Assert.Equal("Say ""hi""", w.TextBox1.Text)
-        Assert.True(w.CheckBox1.Checked)
-        Assert.False(w.CheckBox2.Checked)
+        Assert.Equal(New Object() {"Differential", "Say ""hi""", True, False, definition}, Shown())
     End Sub
 
 End Class

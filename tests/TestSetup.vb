@@ -24,6 +24,13 @@ Module TestSetup
         Return Global.Macrium_Reflect_Quick_Backup.My.MyProject.Forms.FrmICB
     End Function
 
+    ' What a new window shows after its Load: type, comment, the two boxes and the definition.
+    Function Shown() As Object()
+        Dim w As FrmICB = Window(fresh:=True)
+        w.Show()
+        Return {w.ComboBox1.Text, w.TextBox1.Text, w.CheckBox1.Checked, w.CheckBox2.Checked, w.Label1.Text}
+    End Function
+
     ' Runs action while a timer answers every other window that opens, such as a message box,
     ' with answer, and closes it if it is still open; returns how many it met.
     Function CloseOthers(action As Action, Optional answer As Action(Of Form) = Nothing) As Integer

@@ -19,32 +19,15 @@ Public Class WindowTests
     End Sub
 
     <Fact>
-    Sub LoadShowsDefaults()
-        Init("DEF")
-        Dim w As FrmICB = Window(fresh:=True)
-        w.Show()
-        Assert.Equal("Incremental", w.ComboBox1.Text)
-        Assert.Equal("Manual Backup", w.TextBox1.Text)
-        Assert.True(w.CheckBox1.Checked)
-        Assert.True(w.CheckBox2.Checked)
-        Assert.Equal("", w.Label1.Text)
-    End Sub
-
-    <Fact>
-    Sub LoadShowsSavedSettings()
+    Sub LoadShowsSavedSettingsOrDefaults()
         Init("SAV")
+        Assert.Equal(New Object() {"Incremental", "Manual Backup", True, True, ""}, Shown())
         Program.SetSetting("c", "Nightly")
         Program.SetSetting("d", "0")
         Program.SetSetting("t", "0")
         Program.SetSetting("w", "0")
         Program.SetSetting("x", "/defs/Backup.xml")
-        Dim w As FrmICB = Window(fresh:=True)
-        w.Show()
-        Assert.Equal("Full", w.ComboBox1.Text)
-        Assert.Equal("Nightly", w.TextBox1.Text)
-        Assert.False(w.CheckBox1.Checked)
-        Assert.False(w.CheckBox2.Checked)
-        Assert.Equal("/defs/Backup.xml", w.Label1.Text)
+        Assert.Equal(New Object() {"Full", "Nightly", False, False, "/defs/Backup.xml"}, Shown())
     End Sub
 
     <Fact>
