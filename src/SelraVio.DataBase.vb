@@ -37,13 +37,15 @@ Public Class DataBase
 
     Public Shared Sub DbSQLExecuteSingle(ByVal SQLCommand As String)
 
-        Dim objDbCon As New SQLiteConnection()
+        Using objDbCon As New SQLiteConnection()
 
-        objDbCon.ConnectionString = Program.DbPrdConnectionString
-        objDbCon.Open()
-        Dim cmd As New SQLiteCommand(SQLCommand, objDbCon)
-        cmd.ExecuteNonQuery()
-        objDbCon.Close()
+            objDbCon.ConnectionString = Program.DbPrdConnectionString
+            objDbCon.Open()
+            Using cmd As New SQLiteCommand(SQLCommand, objDbCon)
+                cmd.ExecuteNonQuery()
+            End Using
+            objDbCon.Close()
+        End Using
     End Sub
 
     Public Shared Sub DumpTableToCSV(ByVal TableName As String, ByVal SQLCommand As String, ByVal FilePath As String)
@@ -67,21 +69,26 @@ Public Class DataBase
         sqlAdapter = New SQLiteDataAdapter(readSQL)
         sql.Open()
 
-        'Transfert Values From SQL to DataTable
-        sqlAdapter.Fill(dt)
-
-        'Close DB Connection
-        sql.Close()
+        Try
+            'Transfert Values From SQL to DataTable
+            sqlAdapter.Fill(dt)
+        Finally
+            'Close DB Connection
+            sql.Close()
+            sqlAdapter.Dispose()
+            readSQL.Dispose()
+        End Try
 
         'Columns
         Dim columnNames = dt.Columns.Cast(Of DataColumn).Select(Function(column) column.ColumnName)
         ' The first line holds the column names and each row follows on its own line, with fields
-        ' joined by ";". DBNull is written as empty text.
-        strS.AppendLine(String.Join(";", columnNames))
+        ' joined by ";". DBNull is written as empty text. A field holding ";", a double quote or a
+        ' line break is put in double quotes, with its own double quotes doubled.
+        strS.AppendLine(String.Join(";", columnNames.Select(AddressOf CsvField)))
 
         'Rows
         For Each row As DataRow In dt.Rows
-            Dim fields = row.ItemArray.Select(Function(field) field.ToString())
+            Dim fields = row.ItemArray.Select(Function(field) CsvField(field.ToString()))
             strS.AppendLine(String.Join(";", fields))
         Next
 
@@ -98,6 +105,13 @@ Public Class DataBase
         ' This doubles single quotes for use inside an SQL string literal. For example, it's
         ' becomes it''s.
         Return Replace(strIn, "'", "''")
+
+    End Function
+
+    Private Shared Function CsvField(ByVal strIn As String) As String
+
+        If strIn.IndexOfAny({";"c, """"c, vbCr(0), vbLf(0)}) < 0 Then Return strIn
+        Return """" & Replace(strIn, """", """""") & """"
 
     End Function
 
@@ -152,6 +166,7 @@ Public Class DataBase
 
         End Try
 
+        cmd.Dispose()
         conn.Close()
 
     End Function
@@ -182,6 +197,7 @@ Public Class DataBase
 
         End If
 
+        rdr.Close()
         cmd.Dispose()
         conn.Close()
 

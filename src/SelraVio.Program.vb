@@ -107,6 +107,7 @@ Public Class Program
 
         End If
         rdr.Close()
+        cmd.Dispose()
 
         'Close DataBase Connection
         conn.Close()
@@ -139,7 +140,8 @@ Public Class Program
             _myRegistryKey = "Software\Pro Deo Welnedor 1986\" & _myInitials
             ' Make sure that our key is present in The Windows Register
             Dim SubKey_Ref As RegistryKey = Registry.CurrentUser.OpenSubKey(_myRegistryKey, True)
-            If SubKey_Ref Is Nothing Then Registry.CurrentUser.CreateSubKey(_myRegistryKey)
+            If SubKey_Ref Is Nothing Then SubKey_Ref = Registry.CurrentUser.CreateSubKey(_myRegistryKey)
+            SubKey_Ref.Close()
 
         End If
 
