@@ -9,8 +9,8 @@ Imports System.Text
 ''' </summary>
 Public Class DataBase
 
-    Public Shared ReadOnly Closed As Integer = 0
-    Public Shared ReadOnly Open As Integer = 1
+    Public Shared ReadOnly Closed As Integer = ConnectionState.Closed
+    Public Shared ReadOnly Open As Integer = ConnectionState.Open
 
 #Region "public methods"
 
@@ -143,8 +143,7 @@ Public Class DataBase
 
             conn.ConnectionString = Program.DbPrdConnectionString
 
-            ' Closed (0) has the same value as ConnectionState.Closed.
-            If conn.State = Closed Then conn.Open()
+            If conn.State = ConnectionState.Closed Then conn.Open()
 
             cmd.Connection = conn
             cmd.CommandText = SQLCommand
