@@ -51,8 +51,8 @@ Public Class DataBase
     Public Shared Sub DumpTableToCSV(ByVal TableName As String, ByVal SQLCommand As String, ByVal FilePath As String)
 
         Dim sql As SQLiteConnection
-        Dim readSQL As SQLiteCommand = New SQLiteCommand
-        Dim sqlAdapter As New SQLiteDataAdapter
+        Dim readSQL As SQLiteCommand
+        Dim sqlAdapter As SQLiteDataAdapter
         Dim strS As New StringBuilder()
         Dim dt As New DataTable("TableName")
 
