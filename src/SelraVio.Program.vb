@@ -153,8 +153,8 @@ Public Class Program
             _myDbPrdConnectionString = $"Data Source={_myPath}\{_myDbPrdName};Journal Mode=Off;Compress=True;Pooling=True;Max Pool Size=100;version=3"
 
             'Create New DataBase If not present
-            Dim b As New SQLiteConnection(_myDbPrdConnectionString)
-            b.Close()
+            Dim conn As New SQLiteConnection(_myDbPrdConnectionString)
+            conn.Close()
 
             'Create SETTINGS Table if not Exists
             Dim tablename As String = $"{Initials}_SET"
