@@ -95,9 +95,6 @@ Public Class DataBase
         'Write File
         File.WriteAllText(FilePath, strS.ToString())
 
-        'Close DB Connection
-        If sql.State = ConnectionState.Open Then sql.Close()
-
     End Sub
 
     Public Shared Function Escape(ByVal strIn As String) As String
